@@ -26,6 +26,8 @@ Public Class FTS08
   ' Betriebsrichtungen
   Const dVor = Dir.Left
   Const dRuck = Dir.Right
+  Const dAus = Dir.Off        ' Motor aus
+  Const schnell = Speed.Full  ' Fahrmotoren volle Geschwindigkeit
 
   ' Eingänge - Farbanordnung der Fotodioden an Eingängen ab C4 aufwärts
   Const iRechtsRaus = Inp.I3  ' Spuren verlassen
