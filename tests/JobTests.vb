@@ -16,39 +16,52 @@ Public Class JobTests
   Private escapeAfter As Integer = 5000   ' a job still running then is ended with Escape held
 
   Public Sub New()
+
     Environment.SetEnvironmentVariable("FISHFACE_PORT", "USB")
     Environment.SetEnvironmentVariable("FISHFACE_INPUTS", inputs)
     Console.SetOut(log)
     AddHandler Find("lblStatus").TextChanged, Sub() Console.WriteLine("status " & Find("lblStatus").Text)
     form.Show()
+
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
+
     form.Dispose()
     File.Delete(inputs)
+
   End Sub
 
   Private Function Find(ByVal name As String) As Control
+
     Return form.Controls.Find(name, True)(0)
+
   End Function
 
   Private Sub Click(ByVal name As String)
+
     CType(Find(name), Button).PerformClick()
+
   End Sub
 
   Private Function Lines() As String()
+
     Return log.ToString().Split(New String() {Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Trim()).ToArray()
+
   End Function
 
   ' Opens the interface on USB; only what is printed after it is kept.
   Private Sub Open()
+
     Click("cmdAction")
     log.GetStringBuilder().Clear()
+
   End Sub
 
   ' Clicks a command while the sensors go through the states, the first from the start, each next
   ' one logged ("> 1 5") and then set after Pace ms.
   Private Function Run(ByVal name As String, ByVal ParamArray states() As String) As String()
+
     File.WriteAllText(inputs, states(0))
     Dim done As New Threading.ManualResetEvent(False)
     Dim feeder As New Threading.Thread(
@@ -69,48 +82,62 @@ Public Class JobTests
     done.Set()
     feeder.Join()
     Return Lines()
+
   End Function
 
   ' I1 changes count times, the inputs in others staying on.
   Private Shared Function Pulses(ByVal count As Integer, ByVal others As String) As String()
+
     Return Enumerable.Range(1, count).Select(Function(i) If(i Mod 2 = 1, ("1 " & others).Trim(), others)).ToArray()
+
   End Function
 
   Private Shared Function Logged(ByVal states As String()) As IEnumerable(Of String)
+
     Return states.Select(Function(s) ("> " & s).Trim())
+
   End Function
 
   Private Shared Function Segment(ByVal trace As String(), ByVal from As String, ByVal upTo As String) As String()
+
     Return trace.SkipWhile(Function(l) l <> from).TakeWhile(Function(l) l <> upTo).ToArray()
+
   End Function
 
   ' The statuses, the lift, the stops of the right wheel and the horn, for the order of the steps.
   Private Function StepsOf(ByVal name As String) As String
+
     Dim track = Enumerable.Range(0, 200).Select(Function(i) If(i Mod 2 = 0, "5 6", "1 3 4 5 6")).ToArray()
     Return String.Join("|", Run(name, track).Where(Function(l) l.StartsWith("status") OrElse l.StartsWith("SetMotor M4") _
       OrElse l = "SetMotor M1 Off" OrElse l = "SetMotor M3 Left").Select(Function(l) l.Replace("SetMotor ", "")))
+
   End Function
 
   <Fact>
   Public Sub Start_OpensTheWindowWithUsbChosenAndTheCommandsDisabled()
+
     Assert.Equal("Mobile Robots II : Fahrerloses Transportsystem", form.Text)
     Dim ports = CType(Find("cboPortName"), ComboBox)
     Assert.Equal(New String() {"USB", "COM1", "COM2", "COM3", "COM4"}, ports.Items.Cast(Of String)().ToArray())
     Assert.Equal("USB", ports.Text)
     Assert.False(Find("pnlCommands").Enabled)
+
   End Sub
 
   <Fact>
   Public Sub Action_OpensTheUsbInterfaceClearsTheMotorsAndEnablesTheCommands()
+
     Click("cmdAction")
     Assert.Equal(New String() {"OpenInterface ftROBO_first_USB 0 0", "status --- Bei der Arbeit ---", "ClearMotors"}, Lines())
     Assert.False(Find("cmdAction").Enabled)
     Assert.Equal("&ENDE", Find("cmdEnde").Text)
     Assert.True(Find("pnlCommands").Enabled)
+
   End Sub
 
   <Fact>
   Public Sub Action_WithNoInterfaceAtTheComPortShowsTheMessageAndLetsAnotherPortBeTried()
+
     Environment.SetEnvironmentVariable("FISHFACE_PORT", "COM2")
     Dim ports = CType(Find("cboPortName"), ComboBox)
     ports.SelectedIndex = 1
@@ -134,17 +161,21 @@ Public Class JobTests
     Click("cmdAction")
     Assert.Equal("OpenInterface ftIntelligent_IF 2 5", Lines()(1))
     Assert.True(Find("pnlCommands").Enabled)
+
   End Sub
 
   <Fact>
   Public Sub Ende_ClosesTheWindow()
+
     Open()
     Click("cmdEnde")
     Assert.True(form.IsDisposed)
+
   End Sub
 
   <Fact>
   Public Sub SpurFahren_SteersBackToTheTrackUntilBothSensorsAreOffItThenStopsAndHonksTwice()
+
     Open()
     Dim trace = Run("cmdSpur", "", "3", "4", "3 4")
     Assert.All(Segment(trace, "status SpurFahren", "> 3").Skip(1), Sub(l) Assert.EndsWith("Left Full", l))
@@ -161,20 +192,24 @@ Public Class JobTests
     Assert.Equal(New String() {"status SpurFahren", "SetMotor M1 Left Full", "SetMotor M2 Left Full",
                                "SetMotor M2 Right Full"}.Concat(ending), Run("cmdSpur", "3 4"))
     Assert.True(watch.ElapsedMilliseconds >= 2 * (333 + 222))
+
   End Sub
 
   <Fact>
   Public Sub Drehen_TurnsOnTheSpotWhileBothTrackSensorsAreOn()
+
     Open()
     Assert.Equal(New String() {"status Drehen", "SetMotor M1 Left Full", "SetMotor M2 Right Full", "> 3 4 5", "> 3",
                                "SetMotor M1 Off", "SetMotor M2 Off", "status Bereit für neue Befehle"},
                  Run("cmdDrehen", "3 4", "3 4 5", "3", ""))
+
   End Sub
 
   <Theory>
   <InlineData("Aufladen", "5", "Right")>
   <InlineData("Abladen", "6", "Left")>
   Public Sub Laden_DrivesEightPulsesMovesTheLiftUntilItsSensorAndBacksOffSevenPulses(ByVal job As String, ByVal liftSensor As String, ByVal liftDirection As String)
+
     Open()
     Dim forward = Pulses(8, ""), back = Pulses(7, liftSensor)
     Dim expected = New String() {"status " & job, "SetMotor M1 Left Full", "SetMotor M2 Left Full"}.Concat(Logged(forward)) _
@@ -182,28 +217,34 @@ Public Class JobTests
                "SetMotor M1 Right Full", "SetMotor M2 Right Full"}).Concat(Logged(back)) _
       .Concat({"SetMotor M1 Off", "SetMotor M2 Off", "status Bereit für neue Befehle"})
     Assert.Equal(expected, Run("cmd" & job, {""}.Concat(forward).Concat({liftSensor}).Concat(back).ToArray()))
+
   End Sub
 
   <Fact>
   Public Sub Holen_LowersFollowsTheTrackLoadsTurnsFollowsTheTrackAndUnloads()
+
     Open()
     Assert.Equal("status Senken|M4 Left|M4 Off|status SpurFahren|M1 Off|M3 Left|M3 Left|" &
                  "status Aufladen|M1 Off|M4 Right|M4 Off|M1 Off|status Drehen|M1 Off|" &
                  "status SpurFahren|M1 Off|M3 Left|M3 Left|status Abladen|M1 Off|M4 Left|M4 Off|M1 Off|" &
                  "status Bereit für neue Befehle", StepsOf("cmdHolen"))
+
   End Sub
 
   <Fact>
   Public Sub Bringen_FollowsLoadsTurnsFollowsUnloadsTurnsAndFollows()
+
     Open()
     Assert.Equal("status AnFahren|M1 Off|M3 Left|M3 Left|status Aufladen|M1 Off|M4 Right|M4 Off|M1 Off|" &
                  "status Drehen|M1 Off|status SpurFahren|M1 Off|M3 Left|M3 Left|" &
                  "status Abladen|M1 Off|M4 Left|M4 Off|M1 Off|status Drehen|M1 Off|" &
                  "status SpurFahren|M1 Off|M3 Left|M3 Left|status Bereit für neue Befehle", StepsOf("cmdBringen"))
+
   End Sub
 
   <Fact>
   Public Sub Escape_EndsTheLoopsOfDrehenAndSpurFahren()
+
     Open()
     escapeAfter = 300
     Assert.Equal(New String() {"status Drehen", "SetMotor M1 Left Full", "SetMotor M2 Right Full",
@@ -211,6 +252,7 @@ Public Class JobTests
     log.GetStringBuilder().Clear()
     Dim trace = Run("cmdSpur", "")
     Assert.Equal(New String() {"SetMotor M1 Off", "SetMotor M2 Off", "SetMotor M3 Left"}, trace.Skip(trace.Length - 7).Take(3))
+
   End Sub
 
 End Class

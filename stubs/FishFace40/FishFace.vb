@@ -4,7 +4,6 @@
 ' Each call that changes the device prints one line on standard output. Escape held is Finish().
 
 Imports System.IO
-Imports System.Runtime.InteropServices
 Imports System.Threading
 
 Public Enum Inp
@@ -42,7 +41,9 @@ Public Class FishFaceException
   Inherits Exception
 
   Public Sub New(ByVal message As String)
+
     MyBase.New(message)
+
   End Sub
 
 End Class
@@ -57,31 +58,42 @@ Public Class FishFace
 
   ' The third argument of the serial interface is taken and not used here.
   Public Sub OpenInterface(ByVal type As IFTypen, ByVal port As Integer, Optional ByVal extra As Integer = 0)
+
     Dim wanted As String = If(type = IFTypen.ftROBO_first_USB, "USB", "COM" & port)
     If wanted <> If(Environment.GetEnvironmentVariable("FISHFACE_PORT"), "USB") Then
       Throw New FishFaceException("Kein Interface an " & wanted & " gefunden")
     End If
     Report("OpenInterface", type, port, extra)
+
   End Sub
 
   Public Sub CloseInterface()
+
     Report("CloseInterface")
+
   End Sub
 
   Public Sub ClearMotors()
+
     Report("ClearMotors")
+
   End Sub
 
   Public Sub SetMotor(ByVal output As Out, ByVal direction As Dir)
+
     Report("SetMotor", output, direction)
+
   End Sub
 
   Public Sub SetMotor(ByVal output As Out, ByVal direction As Dir, ByVal speed As Speed)
+
     Report("SetMotor", output, direction, speed)
+
   End Sub
 
   ' Bit 0 is I1 ... bit 5 is I6.
   Public Function GetInputs() As Integer
+
     Dim path As String = Environment.GetEnvironmentVariable("FISHFACE_INPUTS")
     Dim bits As Integer = 0
     If path <> "" AndAlso File.Exists(path) Then
@@ -90,20 +102,26 @@ Public Class FishFace
       Next
     End If
     Return bits
+
   End Function
 
   Public Function GetInput(ByVal input As Inp) As Boolean
+
     Return (GetInputs() And (1 << (input - 1))) <> 0
+
   End Function
 
   Public Sub WaitForInput(ByVal input As Inp)
+
     Do Until GetInput(input) OrElse Finish()
       Pause(10)
     Loop
+
   End Sub
 
   ' Each change off to on and on to off counts.
   Public Sub WaitForChange(ByVal input As Inp, ByVal count As Integer)
+
     Dim last As Boolean = GetInput(input)
     Do While count > 0 AndAlso Not Finish()
       Pause(10)
@@ -112,25 +130,32 @@ Public Class FishFace
         count -= 1
       End If
     Loop
+
   End Sub
 
   Public Sub Pause(ByVal milliseconds As Integer)
+
     Thread.Sleep(milliseconds)
+
   End Sub
 
   ' True while the Escape key is held, read from the X display.
   Public Function Finish() As Boolean
+
     If display = IntPtr.Zero Then display = XOpenDisplay(IntPtr.Zero)
     If display = IntPtr.Zero Then Return False
     Dim keys(31) As Byte
     XQueryKeymap(display, keys)
     Dim code As Integer = XKeysymToKeycode(display, New IntPtr(&HFF1B))   ' XK_Escape
     Return (keys(code \ 8) And (1 << (code Mod 8))) <> 0
+
   End Function
 
   Private Shared Sub Report(ByVal ParamArray parts() As Object)
+
     Console.WriteLine(String.Join(" ", parts))
     Console.Out.Flush()
+
   End Sub
 
 End Class
